@@ -264,9 +264,9 @@ BadExit:
             End If
         Next I
         If ColTypSymmetry(Page) = True Then
-            CreateColDims = CreateColDims & ",0"
-        Else
             CreateColDims = CreateColDims & ",1"
+        Else
+            CreateColDims = CreateColDims & ",0"
         End If
         n = ColInsNode(Page)
         CreateColDims = CreateColDims & "," & UserFormat(n, 0)

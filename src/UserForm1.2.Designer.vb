@@ -1004,6 +1004,7 @@ Partial Class UserForm1
         '
         'Config
         '
+        Me.Config.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Config.Location = New System.Drawing.Point(115, 389)
         Me.Config.Name = "Config"
         Me.Config.Size = New System.Drawing.Size(78, 24)

@@ -100,10 +100,10 @@ Partial Public Class UserForm1
 
             Case 3
                 If CHK Then
-                    ColDims(i, 4) = ColDims(i, 3)
-                    ' The free side width is split evenly: with dimension 1 = 40 and dimension 5 =
-                    ' 10, dimension 6 becomes (40 - 10) / 2 = 15.
-                    MVar = (ColDims(i, 1) - ColDims(i, 5)) / 2
+                    ColDims(i, 4) = ColDims(i, 5)
+                    ' The web is centred on the flange: with dimension 1 = 60 and dimension 3 =
+                    ' 20, dimension 6 becomes (60 - 20) / 2 = 20.
+                    MVar = (ColDims(i, 1) - ColDims(i, 3)) / 2
                     ColDims(i, 6) = MVar
                     TDim4.Text = TDim5.Text
                     TDim6.Text = UserFormat(MVar, 1)
@@ -286,8 +286,6 @@ error_:
     End Sub
 
     Private Sub UserForm1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        MultiPage1.SelectedIndex = CurrentPage
-
         'Initializes the columns
         Call FillTiles()
         ' This must run before UpdatePage, which reads ColDimTiles and ColInsTiles.
@@ -300,6 +298,9 @@ error_:
         Else
             RotationCheck.Checked = False
         End If
+        ' Selecting a tab other than the first runs UpdatePage, so the tab is selected only now,
+        ' after the arrays and the rotation box are set.
+        MultiPage1.SelectedIndex = CurrentPage
         Call UpdatePage()
     End Sub
 End Class

@@ -51,7 +51,13 @@ Public Class Dialog
         If box Is Nothing Then Return
         Messages.Add(CStr(Field(box, "msgbox_text")))
         Dim wanted = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-        DirectCast(Field(box, "buttons"), Button()).First(Function(b) b IsNot Nothing AndAlso b.Text = wanted.ToString()).PerformClick()
+        Dim buttons = DirectCast(Field(box, "buttons"), Button()).Where(Function(b) b IsNot Nothing)
+        Dim button = buttons.FirstOrDefault(Function(b) b.Text = wanted.ToString())
+        If button Is Nothing Then
+            If Failure Is Nothing Then Failure = New InvalidOperationException("no " & wanted.ToString() & " for: " & Messages.Last())
+            button = buttons.First()
+        End If
+        button.PerformClick()
     End Sub
 
     ''' <summary>
@@ -78,13 +84,13 @@ Public Class Dialog
     End Function
 
     ''' <summary>
-    ''' Types text into a box and leaves it, which validates it.
+    ''' Types text into a box and leaves it for the Help button, which validates it.
     ''' </summary>
     Public Shared Sub Type(form As Form, name As String, text As String)
         Dim box = Find(Of TextBox)(form, name)
         box.Focus()
         box.Text = text
-        form.Validate()
+        Find(Of Button)(form, "Help").Focus()
     End Sub
 
     Public Shared Sub Click(form As Form, name As String)

@@ -5,6 +5,9 @@ Public Class ExchangeFileTests
 
     <Fact>
     Public Sub SavedFileIsReadBackAndDeleted()
+        Dim appData = Path.Combine(Folder, "AppData")
+        Directory.CreateDirectory(appData)
+        Microsoft.Win32.Registry.SetValue(UserKey, "Reinf2024-2ZmmAppDataPath", appData)
         Cfg.InitArrays()
         Cfg.ColumnType = 3
         For j = 1 To 6
@@ -15,7 +18,7 @@ Public Class ExchangeFileTests
         Cfg.RotationFlag = True
         Cfg.ColAngle = 30
         Assert.True(Cfg.SaveDefaultValues(3, True))
-        Dim lines = File.ReadAllLines(ExchangeFile)
+        Dim lines = File.ReadAllLines(Path.Combine(appData, "ArchColData.txt"))
         Assert.Equal({";ColumnType", "4", ";ColDims", ";RotFlag", "1", ";Rotation", "30.0"}, lines.Where(Function(l, i) i <> 3))
         Assert.Matches("^10.0,20.0,30.0,40.0,50.0,60.0,[01],4,2$", lines(3))
 
@@ -32,7 +35,7 @@ Public Class ExchangeFileTests
         Assert.Equal(2S, Cfg.ColConsNode(3))
         Assert.True(Cfg.RotationFlag)
         Assert.Equal(30.0, Cfg.ColAngle)
-        Assert.False(File.Exists(ExchangeFile))
+        Assert.False(File.Exists(Path.Combine(appData, "ArchColData.txt")))
     End Sub
 
     <Fact>

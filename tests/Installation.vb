@@ -12,6 +12,9 @@ Public MustInherit Class Installation
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
 
     Protected Sub New()
+        ' The plug-in starts with the dialog's control arrays empty.
+        Array.Clear(Cfg.ColDimTiles, 0, Cfg.ColDimTiles.Length)
+        Array.Clear(Cfg.ColInsTiles, 0, Cfg.ColInsTiles.Length)
         Program.ImportRegFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ArchColumns.reg"))
         Directory.CreateDirectory(Folder)
         Environment.CurrentDirectory = Folder

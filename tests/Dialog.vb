@@ -43,7 +43,7 @@ Public Class Dialog
             boxTimer.Start()
             Answering = work()
         End Using
-        If Failure IsNot Nothing Then Throw New Exception("a step failed", Failure)
+        If Failure IsNot Nothing Then Throw New Exception("the dialog failed", Failure)
     End Function
 
     Private Sub AnswerMessageBox(sender As Object, e As EventArgs)

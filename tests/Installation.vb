@@ -7,6 +7,7 @@ Imports Microsoft.Win32
 ''' help folder of those settings) points.
 ''' </summary>
 Public MustInherit Class Installation
+    Implements IDisposable
     Public Const UserKey As String = "HKEY_CURRENT_USER\Software\BelsaFen\Reinf2024-2Z"
     Public Const HelpKey As String = "HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\BelsaFen\Reinf2024-2Z"
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
@@ -25,6 +26,10 @@ Public MustInherit Class Installation
             Return Path.Combine(Folder, "ArchColData.txt")
         End Get
     End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Folder, True)
+    End Sub
 
     Protected Shared Function Stored(subKey As String, name As String) As String
         Return CStr(Registry.GetValue(UserKey & "\" & subKey, name, Nothing))

@@ -83,6 +83,10 @@ Public Class Dialog
         Return DirectCast(form.Controls.Find(name, True).Single(), T)
     End Function
 
+    Public Shared Function Text(form As Form, name As String) As String
+        Return Find(Of TextBox)(form, name).Text
+    End Function
+
     ''' <summary>
     ''' Types text into a box and leaves it for the Help button, which validates it.
     ''' </summary>

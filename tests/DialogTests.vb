@@ -14,7 +14,7 @@ Public Class DialogTests
         Store("Default\ArchCol", "ColumnType", "4")
         Dim shown As String = Nothing
         Dim result = New Dialog().Run(
-            Sub(f) shown = Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex & ":" & Dialog.Find(Of TextBox)(f, "TDim6").Text,
+            Sub(f) shown = Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex & ":" & Dialog.Text(f, "TDim6"),
             Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("3:20.0", shown)
         Assert.Equal(0, result)
@@ -26,9 +26,9 @@ Public Class DialogTests
         File.WriteAllLines(ExchangeFile, {";ColumnType", "2", ";ColDims", "50,70,20,25,0,3,1", ";RotFlag", "0", ";Rotation", "15"})
         Dim shown As String = Nothing
         Call New Dialog().Run(
-            Sub(f) shown = String.Join("|", Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex, Dialog.Find(Of TextBox)(f, "GDim1").Text,
-                                       Dialog.Find(Of TextBox)(f, "GDim4").Text, Dialog.Find(Of RadioButton)(f, "GInsPoint3").Checked,
-                                       Dialog.Find(Of TextBox)(f, "Angle").Text),
+            Sub(f) shown = String.Join("|", Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex, Dialog.Text(f, "GDim1"),
+                                       Dialog.Text(f, "GDim4"), Dialog.Find(Of RadioButton)(f, "GInsPoint3").Checked,
+                                       Dialog.Text(f, "Angle")),
             Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("1|50.0|25.0|True|15", shown)
         Assert.False(File.Exists(ExchangeFile))
@@ -49,10 +49,10 @@ Public Class DialogTests
         Call New Dialog().Run(
             Sub(f)
                 Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex = 2
-                circle = String.Join("|", Cfg.ColumnType, Dialog.Find(Of TextBox)(f, "CDim1").Text, Dialog.Find(Of CheckBox)(f, "Mirror").Visible,
+                circle = String.Join("|", Cfg.ColumnType, Dialog.Text(f, "CDim1"), Dialog.Find(Of CheckBox)(f, "Mirror").Visible,
                                      Dialog.Find(Of GroupBox)(f, "Frame1").Enabled)
                 Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex = 4
-                zed = String.Join("|", Cfg.ColumnType, Dialog.Find(Of TextBox)(f, "ZDim3").Text, Dialog.Find(Of CheckBox)(f, "Mirror").Visible,
+                zed = String.Join("|", Cfg.ColumnType, Dialog.Text(f, "ZDim3"), Dialog.Find(Of CheckBox)(f, "Mirror").Visible,
                                   Dialog.Find(Of GroupBox)(f, "Frame1").Enabled, Dialog.Find(Of RadioButton)(f, "zInsPoint1").Checked)
             End Sub,
             Sub(f) Dialog.Click(f, "Cancel"))
@@ -68,7 +68,7 @@ Public Class DialogTests
             Sub(f)
                 Dialog.Type(f, "ODim1", "45")
                 Dialog.Type(f, "ODim2", "abc")
-                shown = Dialog.Find(Of TextBox)(f, "ODim1").Text & "|" & Dialog.Find(Of TextBox)(f, "ODim2").Text
+                shown = Dialog.Text(f, "ODim1") & "|" & Dialog.Text(f, "ODim2")
             End Sub,
             Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("45.0|60.0", shown)

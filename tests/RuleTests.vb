@@ -4,17 +4,13 @@
 Public Class RuleTests
     Inherits Installation
 
-    Private Shared Function Text(form As Form, name As String) As String
-        Return Dialog.Find(Of TextBox)(form, name).Text
-    End Function
-
     <Fact>
     Public Sub ZeroOrNegativeIsRejected()
         Dim shown As String = Nothing
         Dim d As New Dialog()
         d.Run(Sub(f)
                   Dialog.Type(f, "ODim1", "-5")
-                  shown = Text(f, "ODim1")
+                  shown = Dialog.Text(f, "ODim1")
               End Sub,
               Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("40.0", shown)
@@ -28,7 +24,7 @@ Public Class RuleTests
         d.Run(Sub(f)
                   Dialog.Type(f, "ODim1", "10")
                   Dialog.Type(f, "ODim2", "12")
-                  shown = Text(f, "ODim1") & "|" & Text(f, "ODim2")
+                  shown = Dialog.Text(f, "ODim1") & "|" & Dialog.Text(f, "ODim2")
               End Sub,
               Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("40.0|12.0", shown)
@@ -44,9 +40,9 @@ Public Class RuleTests
         Dim d As New Dialog()
         d.Run(Sub(f)
                   Dialog.Type(f, "GDim1", "28")
-                  shown = Text(f, "GDim1")
+                  shown = Dialog.Text(f, "GDim1")
                   Dialog.Type(f, "GDim1", "30")
-                  shown &= "|" & Text(f, "GDim1")
+                  shown &= "|" & Dialog.Text(f, "GDim1")
               End Sub,
               Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("60.0|30.0", shown)
@@ -62,10 +58,10 @@ Public Class RuleTests
         Call New Dialog().Run(
             Sub(f)
                 Dialog.Type(f, "GDim1", "70")
-                shown = Text(f, "GDim2")
+                shown = Dialog.Text(f, "GDim2")
                 Dialog.Find(Of TabControl)(f, "MultiPage1").SelectedIndex = 3
                 Dialog.Type(f, "TDim1", "70")
-                shown &= "|" & Text(f, "TDim6")
+                shown &= "|" & Dialog.Text(f, "TDim6")
             End Sub,
             Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("70.0|25.0", shown)
@@ -80,9 +76,9 @@ Public Class RuleTests
         Dim d As New Dialog(DialogResult.Yes, DialogResult.OK, DialogResult.No)
         d.Run(Sub(f)
                   Dialog.Type(f, "ZDim4", "58")
-                  shown = Text(f, "ZDim4")
+                  shown = Dialog.Text(f, "ZDim4")
                   Dialog.Type(f, "ZDim4", "30")
-                  shown &= "|" & String.Join("|", Text(f, "ZDim4"), Text(f, "ZDim1"), Text(f, "ZDim2"))
+                  shown &= "|" & String.Join("|", Dialog.Text(f, "ZDim4"), Dialog.Text(f, "ZDim1"), Dialog.Text(f, "ZDim2"))
               End Sub,
               Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("20.0|30.0|70.0|70.0", shown)

@@ -37,7 +37,7 @@ Public Class SlipTests
         Call New Dialog().Run(
             Sub(f)
                 Dialog.Find(Of CheckBox)(f, "Mirror").Checked = True
-                shown = Dialog.Find(Of TextBox)(f, "TDim4").Text & "|" & Dialog.Find(Of TextBox)(f, "TDim6").Text
+                shown = Dialog.Text(f, "TDim4") & "|" & Dialog.Text(f, "TDim6")
             End Sub,
             Sub(f) Dialog.Click(f, "OK"))
         Assert.Equal("10.0|20.0", shown)

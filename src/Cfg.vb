@@ -151,6 +151,7 @@ Public Module Cfg
         Return True
 BadExit:
         MsgBox("File Reading error: " & Str(Err.Number), MsgBoxStyle.Critical)
+        FileClose(1)
         ReadTempFile = False
     End Function
 
@@ -181,6 +182,7 @@ BadExit:
                 Subs = TextUtilities.GetSubStrings(QueryResult, ",")
                 n = ColTypDimNo(I)
                 ColInsNode(I) = Subs(n + 1)
+                ColConsNode(I) = CShort(Val(Subs(n + 2)))
                 If Subs(n) = "0" Then
                     ColTypSymmetry(I) = False
                 Else
@@ -252,9 +254,7 @@ BadExit:
         CreateColDims = ""
         Dim I As Short
         Dim n As Short = ColTypDimNo(Page)
-        ' Value is a Short, so each dimension is rounded to a whole number here, e.g. 37.6 becomes
-        ' 38.
-        Dim Value As Short
+        Dim Value As Double
         For I = 1 To n
             Value = ColDims(Page, I)
             If I = 1 Then
@@ -369,7 +369,7 @@ BadExit:
         AcadKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Configuration\ArchCol"
         Item = "VbaColRet"
         QueryResult = My.Computer.Registry.GetValue(AcadKey, Item, "")
-        I = CInt(QueryResult)
+        I = CInt(Val(QueryResult))
         Return I
     End Function
     Public Sub SaveColRet()

@@ -66,7 +66,7 @@ Module TextUtilities
                     '--
                     'save the last element in the array
                     '--
-                    ReDim Preserve Slist(UBound(Slist) + 1)
+                    If Slist(0) <> Text Then ReDim Preserve Slist(UBound(Slist) + 1)
                     Slist(UBound(Slist)) = PRemainder
                     '--exit do all loops are done
                     '--
@@ -87,9 +87,10 @@ Module TextUtilities
                     '--
                     'in the first loop set the first element in the array
                     '--
-                    If PCounter = 0 Then
-                        ' On the first pass this discards the seed copy of Text held in Slist(0).
-                        ' On later passes the array grows by one.
+                    If Slist(0) = Text Then
+                        ' Until a field is stored this discards the seed copy of Text held in
+                        ' Slist(0), which no field equals, as no field holds Char1. Then the
+                        ' array grows by one.
                         ReDim Slist(0)
                     Else
                         ReDim Preserve Slist(UBound(Slist) + 1)

@@ -12,10 +12,11 @@ Partial Public Class UserForm1
     Private Sub TDim4_Validating(sender As Object, e As CancelEventArgs) Handles TDim4.Validating
         Dim I As Integer = 3, J As Integer = 4
         Dim S As String = TDim4.Text
-        ' Val reads only the leading number, so "250mm" compares as 250 and empty text compares as
-        ' 0. If that equals the stored value, the entry is neither checked nor reformatted.
+        ' Atof reads only the leading number, a comma as the point, so "250mm" compares as 250,
+        ' "40,5" as 40.5 and empty text as 0. If that equals the stored value, the entry is
+        ' neither checked nor reformatted.
         ' e.Cancel keeps its default False, so focus moves on.
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         ' A True result from CheckColumnDim is taken as a rejection. Cancelling the event keeps
         ' focus in this box.
@@ -35,15 +36,15 @@ Partial Public Class UserForm1
             ' The value is stored before the box is reformatted. Both use the same text read into
             ' S, so the box and Cfg hold the same number. For example, typing "250mm" stores 250
             ' and shows UserFormat(250, 1).
-            Cfg.ColDims(I, J) = Val(TDim4.Text)
-            TDim4.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(TDim4.Text)
+            TDim4.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
     Private Sub TDim5_Validating(sender As Object, e As CancelEventArgs) Handles TDim5.Validating
         Dim I As Integer = 3, J As Integer = 5
         Dim S As String = TDim5.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -54,15 +55,15 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(TDim5.Text)
-            TDim5.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(TDim5.Text)
+            TDim5.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
     Private Sub TDim6_Validating(sender As Object, e As CancelEventArgs) Handles TDim6.Validating
         Dim I As Integer = 3, J As Integer = 6
         Dim S As String = TDim6.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -73,8 +74,8 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(TDim6.Text)
-            TDim6.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(TDim6.Text)
+            TDim6.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -86,7 +87,7 @@ Partial Public Class UserForm1
     Private Sub ZDim1_Validating(sender As Object, e As CancelEventArgs) Handles ZDim1.Validating
         Dim I As Integer = 4, J As Integer = 1
         Dim S As String = ZDim1.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -97,14 +98,14 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(ZDim1.Text)
-            ZDim1.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(ZDim1.Text)
+            ZDim1.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
     Private Sub ZDim2_Validating(sender As Object, e As CancelEventArgs) Handles ZDim2.Validating
         Dim I As Integer = 4, J As Integer = 2
         Dim S As String = ZDim2.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -115,14 +116,14 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(ZDim2.Text)
-            ZDim2.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(ZDim2.Text)
+            ZDim2.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
     Private Sub ZDim3_Validating(sender As Object, e As CancelEventArgs) Handles ZDim3.Validating
         Dim I As Integer = 4, J As Integer = 3
         Dim S As String = ZDim3.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -133,14 +134,14 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(ZDim3.Text)
-            ZDim3.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(ZDim3.Text)
+            ZDim3.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
     Private Sub ZDim4_Validating(sender As Object, e As CancelEventArgs) Handles ZDim4.Validating
         Dim I As Integer = 4, J As Integer = 4
         Dim S As String = ZDim4.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -151,14 +152,14 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(ZDim4.Text)
-            ZDim4.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(ZDim4.Text)
+            ZDim4.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
     Private Sub ZDim5_Validating(sender As Object, e As CancelEventArgs) Handles ZDim5.Validating
         Dim I As Integer = 4, J As Integer = 5
         Dim S As String = ZDim5.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -169,14 +170,14 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(ZDim5.Text)
-            ZDim5.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(ZDim5.Text)
+            ZDim5.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
     Private Sub ZDim6_Validating(sender As Object, e As CancelEventArgs) Handles ZDim6.Validating
         Dim I As Integer = 4, J As Integer = 6
         Dim S As String = ZDim6.Text
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -187,8 +188,8 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(ZDim6.Text)
-            ZDim6.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(ZDim6.Text)
+            ZDim6.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -199,7 +200,7 @@ Partial Public Class UserForm1
         Dim I As Integer = 5, J As Integer = 1
         Dim S As String = PDim1.Text
 
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -211,15 +212,15 @@ Partial Public Class UserForm1
             End With
 
         Else
-            Cfg.ColDims(I, J) = Val(PDim1.Text)
-            PDim1.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(PDim1.Text)
+            PDim1.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
     Private Sub PDim2_Validating(sender As Object, e As CancelEventArgs) Handles PDim2.Validating
         Dim I As Integer = 5, J As Integer = 2
         Dim S As String = PDim2.Text
 
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
 
@@ -232,8 +233,8 @@ Partial Public Class UserForm1
             End With
 
         Else
-            Cfg.ColDims(I, J) = Val(PDim2.Text)
-            PDim2.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(PDim2.Text)
+            PDim2.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -241,7 +242,7 @@ Partial Public Class UserForm1
         Dim I As Integer = 5, J As Integer = 3
         Dim S As String = PDim3.Text
 
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -252,8 +253,8 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(PDim3.Text)
-            PDim3.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(PDim3.Text)
+            PDim3.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -261,7 +262,7 @@ Partial Public Class UserForm1
         Dim I As Integer = 5, J As Integer = 4
         Dim S As String = PDim4.Text
 
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -272,8 +273,8 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(PDim4.Text)
-            PDim4.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(PDim4.Text)
+            PDim4.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -281,7 +282,7 @@ Partial Public Class UserForm1
         Dim I As Integer = 5, J As Integer = 5
         Dim S As String = PDim5.Text
 
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -292,8 +293,8 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(PDim5.Text)
-            PDim5.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(PDim5.Text)
+            PDim5.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -301,7 +302,7 @@ Partial Public Class UserForm1
         Dim I As Integer = 5, J As Integer = 6
         Dim S As String = PDim6.Text
 
-        If Val(S) = Cfg.ColDims(I, J) Then Exit Sub
+        If Atof(S) = Cfg.ColDims(I, J) Then Exit Sub
 
         e.Cancel = CheckColumnDim(S, I, J)
         If e.Cancel Then
@@ -312,8 +313,8 @@ Partial Public Class UserForm1
                 .SelectionLength = Len(.Text)
             End With
         Else
-            Cfg.ColDims(I, J) = Val(PDim6.Text)
-            PDim6.Text = UserFormat(Val(S), 1)
+            Cfg.ColDims(I, J) = Atof(PDim6.Text)
+            PDim6.Text = UserFormat(Atof(S), 1)
         End If
     End Sub
 
@@ -341,7 +342,7 @@ Partial Public Class UserForm1
         Else
             ' Set explicitly so that focus can leave once a numeric angle has been accepted.
             e.Cancel = False
-            Cfg.ColAngle = Val(S)
+            Cfg.ColAngle = Atof(S)
             ' The box shows the stored Cfg value, so box and settings agree after every accepted
             ' entry.
             Angle.Text = TrailZero(Cfg.ColAngle)

@@ -25,7 +25,7 @@ Partial Public Class UserForm1
         End If
 
         'ΝΕΟ ΜΕ TEXTUTILITIES::USERFORMAT: 08/02/19
-        Dim UserDim As Double = Microsoft.VisualBasic.Val(Text)    'χρήστης δίνει τιμή
+        Dim UserDim As Double = Atof(Text)    'χρήστης δίνει τιμή
         Dim min, tmp As Double
 
         'Check that a positive number is given 

@@ -46,7 +46,8 @@ Partial Public Class UserForm1
                 On Error Resume Next
                 ' Err is cleared first so that the check below sees only a failure from Shell.
                 Err.Clear()
-                taskid = Shell("Hh.exe " + cmd, AppWinStyle.NormalFocus, False)
+                ' The path is quoted, as a folder such as Program Files holds spaces.
+                taskid = Shell("Hh.exe """ + cmd + """", AppWinStyle.NormalFocus, False)
                 If Err.Number <> 0 Then
                     MsgBox("Error: cannot open Help File (ArchHelp.chm)!",
                            MsgBoxStyle.Critical)
@@ -59,7 +60,13 @@ Partial Public Class UserForm1
                        MsgBoxStyle.Critical)
             End If
         Else
+            ' A viewer the user has closed can't be brought forward, so it is started anew.
+            On Error Resume Next
             AppActivate(HelpFileHwnd)
+            If Err.Number <> 0 Then
+                HelpFileHwnd = 0
+                Call Help_Click(sender, e)
+            End If
         End If
     End Sub
 

@@ -163,10 +163,10 @@ Partial Public Class UserForm1
         ' Every dimension box follows this pattern. ColDims(row, column) holds the accepted value,
         ' with row 0 for the O boxes, 1 for G, 2 for C and 3 for T.
         Dim stxt As String = ODim1.Text
-        ' Val reads only the leading number, so "12abc" gives 12 and text with no leading number
-        ' gives 0. If that number equals the stored value, the text is neither checked nor
-        ' reformatted.
-        If Val(stxt) <> Cfg.ColDims(0, 1) Then
+        ' Atof reads only the leading number, a comma as the point, so "12abc" gives 12, "40,5"
+        ' gives 40.5 and text with no leading number gives 0. If that number equals the stored
+        ' value, the text is neither checked nor reformatted.
+        If Atof(stxt) <> Cfg.ColDims(0, 1) Then
             ' CheckColumnDim's result goes straight into e.Cancel, so True means the entry is
             ' rejected and focus stays in this box.
             e.Cancel = CheckColumnDim(stxt, 0, 1)
@@ -184,8 +184,8 @@ Partial Public Class UserForm1
                 ' The stored value is parsed from the raw text, not from the UserFormat result. If
                 ' the formatted text parses back to a different number, the next Validating sees a
                 ' change and checks it again.
-                Cfg.ColDims(0, 1) = Val(ODim1.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(0, 1) = Atof(ODim1.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 ODim1.Text = stxt
             End If
         End If
@@ -195,7 +195,7 @@ Partial Public Class UserForm1
     ''' </summary>
     Private Sub ODim2_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ODim2.Validating
         Dim stxt As String = ODim2.Text
-        If Val(stxt) <> Cfg.ColDims(0, 2) Then
+        If Atof(stxt) <> Cfg.ColDims(0, 2) Then
             e.Cancel = CheckColumnDim(stxt, 0, 2)
             If e.Cancel Then
                 With ODim2
@@ -205,8 +205,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(0, 2) = Val(ODim2.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(0, 2) = Atof(ODim2.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 ODim2.Text = stxt
             End If
         End If
@@ -217,7 +217,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 1
         Dim c As Integer : c = 1
         Dim stxt As String = GDim1.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With GDim1
@@ -227,8 +227,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(GDim1.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(GDim1.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 GDim1.Text = stxt
             End If
         End If
@@ -237,7 +237,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 1
         Dim c As Integer : c = 2
         Dim stxt As String = GDim2.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With GDim2
@@ -247,8 +247,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(GDim2.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(GDim2.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 GDim2.Text = stxt
             End If
         End If
@@ -257,7 +257,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 1
         Dim c As Integer : c = 3
         Dim stxt As String = GDim3.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With GDim3
@@ -267,8 +267,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(GDim3.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(GDim3.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 GDim3.Text = stxt
             End If
         End If
@@ -277,7 +277,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 1
         Dim c As Integer : c = 4
         Dim stxt As String = GDim4.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With GDim4
@@ -287,8 +287,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(GDim4.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(GDim4.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 GDim4.Text = stxt
             End If
         End If
@@ -298,7 +298,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 2
         Dim c As Integer : c = 1
         Dim stxt As String = CDim1.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With CDim1
@@ -308,8 +308,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(CDim1.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(CDim1.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 CDim1.Text = stxt
             End If
         End If
@@ -319,7 +319,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 3
         Dim c As Integer : c = 1
         Dim stxt As String = TDim1.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With TDim1
@@ -329,8 +329,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(TDim1.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(TDim1.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 TDim1.Text = stxt
             End If
         End If
@@ -339,7 +339,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 3
         Dim c As Integer : c = 2
         Dim stxt As String = TDim2.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With TDim2
@@ -349,8 +349,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(TDim2.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(TDim2.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 TDim2.Text = stxt
             End If
         End If
@@ -359,7 +359,7 @@ Partial Public Class UserForm1
         Dim r As Integer : r = 3
         Dim c As Integer : c = 3
         Dim stxt As String = TDim3.Text
-        If Val(stxt) <> Cfg.ColDims(r, c) Then
+        If Atof(stxt) <> Cfg.ColDims(r, c) Then
             e.Cancel = CheckColumnDim(stxt, r, c)
             If e.Cancel Then
                 With TDim3
@@ -369,8 +369,8 @@ Partial Public Class UserForm1
                     .SelectionLength = Len(.Text)
                 End With
             Else
-                Cfg.ColDims(r, c) = Val(TDim3.Text)
-                stxt = UserFormat(Val(stxt), 1)
+                Cfg.ColDims(r, c) = Atof(TDim3.Text)
+                stxt = UserFormat(Atof(stxt), 1)
                 TDim3.Text = stxt
             End If
         End If

@@ -41,6 +41,13 @@ Public Class DialogTests
         Assert.Equal(0, d.Run())
         Assert.Equal({"File Opening error:  53"}, d.Messages)
         Assert.Equal("0", Stored("Configuration\ArchCol", "VbaColRet"))
+        ' With no VbaColRet value at all the exchange file is read too.
+        Using key = Registry.CurrentUser.OpenSubKey("Software\BelsaFen\Reinf2024-2Z\Configuration\ArchCol", True)
+            key.DeleteValue("VbaColRet")
+        End Using
+        Dim again As New Dialog()
+        Assert.Equal(0, again.Run())
+        Assert.Equal(d.Messages, again.Messages)
     End Sub
 
     <Fact>
@@ -69,20 +76,24 @@ Public Class DialogTests
                 Dialog.Type(f, "ODim1", "45")
                 Dialog.Type(f, "ODim2", "abc")
                 shown = Dialog.Text(f, "ODim1") & "|" & Dialog.Text(f, "ODim2")
+                InGreek(Sub() Dialog.Type(f, "ODim1", "45,5"))
+                shown &= "|" & Dialog.Text(f, "ODim1")
             End Sub,
             Sub(f) Dialog.Click(f, "Cancel"))
-        Assert.Equal("45.0|60.0", shown)
-        Assert.Equal(45.0, Cfg.ColDims(0, 1))
+        Assert.Equal("45.0|60.0|45.5", shown)
+        Assert.Equal(45.5, Cfg.ColDims(0, 1))
         Assert.Equal(60.0, Cfg.ColDims(0, 2))
         Assert.Equal(NotANumber, d.Messages.First())
     End Sub
 
     <Fact>
     Public Sub InsertionPointIsSaved()
+        Store("Default\ArchCol", "Dimensions1", "40,60,0,0,2")
         Call New Dialog().Run(
             Sub(f) Dialog.Find(Of RadioButton)(f, "InsPoint3").Checked = True,
             Sub(f) Dialog.Click(f, "OK"))
-        Assert.Equal("3", Stored("Default\ArchCol", "Dimensions1").Split(","c)(3))
+        ' The connection node read from the registry is saved with it.
+        Assert.Equal("40.0,60.0,0,3,2", Stored("Default\ArchCol", "Dimensions1"))
     End Sub
 
     <Fact>
@@ -118,11 +129,13 @@ Public Class DialogTests
                 angle = box.Text
                 Dialog.Type(f, "Angle", "30.5")
                 angle &= "|" & box.Text
+                InGreek(Sub() Dialog.Type(f, "Angle", "12,5"))
+                angle &= "|" & box.Text
             End Sub,
             Sub(f) Dialog.Click(f, "Cancel"))
         Assert.Equal("False|True", locked)
-        Assert.Equal("0|30.5", angle)
-        Assert.Equal(30.5, Cfg.ColAngle)
+        Assert.Equal("0|30.5|12.5", angle)
+        Assert.Equal(12.5, Cfg.ColAngle)
         Assert.Equal(NotANumber, d.Messages.First())
     End Sub
 
@@ -167,6 +180,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub HelpStartsTheViewerOnceOnItsTopic()
+        Registry.SetValue(HelpKey, "Reinf2024-2ZPath", "C:\Program Files\BelsaFen")
         ' A help viewer that notes what it was asked to show.
         Dim viewer = Path.Combine(Folder, "Hh.exe"), log = Path.Combine(Folder, "help.log")
         File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & log & """" & vbLf)
@@ -182,7 +196,7 @@ Public Class DialogTests
             Threading.Thread.Sleep(50)
         End While
         Threading.Thread.Sleep(200)
-        Assert.Equal({".\ArchHelp.chm::ar_ch2_2.htm"}, File.ReadAllLines(log))
+        Assert.Equal({"C:\Program Files\BelsaFen\ArchHelp.chm::ar_ch2_2.htm"}, File.ReadAllLines(log))
         Assert.DoesNotContain(d.Messages, Function(m) m.StartsWith("Error"))
     End Sub
 

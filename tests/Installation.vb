@@ -35,6 +35,19 @@ Public MustInherit Class Installation
         Return CStr(Registry.GetValue(UserKey & "\" & subKey, name, Nothing))
     End Function
 
+    ''' <summary>
+    ''' Runs work as on a Greek system, where a comma is the decimal point.
+    ''' </summary>
+    Protected Shared Sub InGreek(work As Action)
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("el-GR")
+        Try
+            work()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     Protected Shared Sub Store(subKey As String, name As String, value As String)
         Registry.SetValue(UserKey & "\" & subKey, name, value)
     End Sub

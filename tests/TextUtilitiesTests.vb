@@ -4,6 +4,8 @@ Public Class TextUtilitiesTests
     Public Sub GetSubStringsDropsEmptyFields()
         Assert.Equal({"40", "60", "0"}, TextUtilities.GetSubStrings("40,,60,0,", ","))
         Assert.Equal({"40"}, TextUtilities.GetSubStrings("40", ","))
+        Assert.Equal({"40", "60"}, TextUtilities.GetSubStrings(",40,60", ","))
+        Assert.Equal({"40"}, TextUtilities.GetSubStrings(",40", ","))
     End Sub
 
     <Fact>

@@ -66,7 +66,7 @@ Module TextUtilities
                     '--
                     'save the last element in the array
                     '--
-                    If Slist(0) <> Text Then ReDim Preserve Slist(UBound(Slist) + 1)
+                    If PCounter > 0 Then ReDim Preserve Slist(UBound(Slist) + 1)
                     Slist(UBound(Slist)) = PRemainder
                     '--exit do all loops are done
                     '--
@@ -87,16 +87,17 @@ Module TextUtilities
                     '--
                     'in the first loop set the first element in the array
                     '--
-                    If Slist(0) = Text Then
-                        ' Until a field is stored this discards the seed copy of Text held in
-                        ' Slist(0), which no field equals, as no field holds Char1. Then the
-                        ' array grows by one.
+                    If PCounter = 0 Then
+                        ' PCounter counts the fields stored, so the first field discards the seed
+                        ' copy of Text held in Slist(0), even after leading separators. Later
+                        ' fields grow the array by one.
                         ReDim Slist(0)
                     Else
                         ReDim Preserve Slist(UBound(Slist) + 1)
                     End If
                     '--
                     Slist(UBound(Slist)) = Left(PRemainder, InspCount - 1)
+                    PCounter = PCounter + 1
                     '--
                     'remove the element till char 1 (/r/)
                     '--
@@ -113,7 +114,6 @@ Module TextUtilities
                 Ble1 = True
             End If
             '--
-            PCounter = PCounter + 1
         Loop
         '-------------------------------------------------------------------------------------------
         'Set the function value

@@ -67,9 +67,7 @@ Public Module Cfg
             ' Error 55 is "file already open": file number 1 is closed and the open is tried once
             ' more.
             If Err.Number = 55 Then
-                Dim I2(0) As Integer
-                I2(0) = 1
-                FileClose(I2)
+                FileClose(1)
                 Err.Clear()
                 On Error Resume Next
                 FileOpen(FreeFile(), TempPath, OpenMode.Input, OpenAccess.Read)
@@ -138,9 +136,7 @@ Public Module Cfg
             ColAngle = Atof(Line)
         End If
         '***Close and kill file***
-        Dim I3(0) As Integer
-        I3(0) = 1
-        FileClose(I3)
+        FileClose(1)
         ' A failed delete only warns; the data has already been read, so the result stays True.
         On Error Resume Next
         ' The exchange file is removed after reading, so its values are applied only once.
@@ -292,12 +288,7 @@ BadExit:
                 Value = UserFormat(I, 0)
                 My.Computer.Registry.SetValue(AcadKey, Item, Value)
 
-                Dim V2 As String
-                ' CreateColDims takes a ByRef Short, so a Short copy is passed and written back.
-                Dim CurrentPage2 As Short = CShort(CurrentPage)
-                V2 = CreateColDims(CurrentPage2)
-                CurrentPage = CurrentPage2
-                Value = V2
+                Value = CreateColDims(CurrentPage)
                 Item = "Dimensions" & UserFormat(I, 0)
                 My.Computer.Registry.SetValue(AcadKey, Item, Value)
 
@@ -316,8 +307,7 @@ BadExit:
         End If
 
         '***Write temporary file (for use by AutoLisp program)***
-        Dim Version2 As String = RegistryUtilities.GetKeyAppDataPath
-        TraceFile = Version2
+        TraceFile = RegistryUtilities.GetKeyAppDataPath
         TraceFile = TraceFile & "\ArchColData.txt"
 
         '***Open Temporary File***
@@ -334,8 +324,7 @@ BadExit:
             Value = UserFormat(ColumnType + 1, 0)
             PrintLine(1, Value)
             '**************************************
-            Value = ";ColDims"
-            PrintLine(1, Value)
+            PrintLine(1, ";ColDims")
             Value = CreateColDims(ColumnType)
             PrintLine(1, Value)
             '**************************************
@@ -352,9 +341,7 @@ BadExit:
             PrintLine(1, Value)
         End If
         '**************************************
-        Dim I2(0) As Integer
-        I2(0) = 1
-        FileClose(I2)
+        FileClose(1)
         Return True
 BadExit:
         Return False
@@ -365,12 +352,10 @@ BadExit:
         Dim AcadKey As String
         Dim Item As String
         Dim QueryResult As String
-        Dim I As Integer = 1
         AcadKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Configuration\ArchCol"
         Item = "VbaColRet"
         QueryResult = My.Computer.Registry.GetValue(AcadKey, Item, "")
-        I = CInt(Val(QueryResult))
-        Return I
+        Return CInt(Val(QueryResult))
     End Function
     Public Sub SaveColRet()
         Dim Version As String

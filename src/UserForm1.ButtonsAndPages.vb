@@ -3,7 +3,7 @@ Partial Public Class UserForm1
 
     Private Sub Config_Click(sender As Object, e As EventArgs) Handles Config.Click
         ' VbRet tells the caller how the form closed: 3 for this button, 1 for OK, 0 for Cancel.
-        Call SaveDefaultValues(3, 1)
+        Call SaveDefaultValues(3, True)
         VbRet = 3
         Me.Close()
     End Sub
@@ -13,7 +13,7 @@ Partial Public Class UserForm1
         Me.Close()
     End Sub
     Private Sub OK_Click(sender As Object, e As EventArgs) Handles OK.Click
-        Call SaveDefaultValues(1, 1)
+        Call SaveDefaultValues(1, True)
         VbRet = 1
         Me.Close()
     End Sub

@@ -26,7 +26,7 @@ Public Module Cfg
     Public ColTypSymmetry(MaxColNo) As Boolean
     Public AttFlags() As Object
     Public CurrentPage As Integer
-    Public HelpFileHwnd, VbRet As Integer
+    Public HelpProcessId, VbRet As Integer
     Public FirstTime As Boolean
 
     ''' <summary>
@@ -153,7 +153,7 @@ BadExit:
 
     Public Function InitColDims(ByRef Full As Boolean) As Boolean
         Dim Version As String
-        Dim AcadKey, Item As String
+        Dim RegKey, Item As String
         Dim I, J, n As Short
 
         ' Any error shows its description and returns False, and VbaColumn then stores VbaColRet =
@@ -161,12 +161,12 @@ BadExit:
         On Error GoTo BadExit
         Version = RegistryUtilities.GetKeyVersion
         If Full Then InitArrays()
-        AcadKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Default\ArchCol"
+        RegKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Default\ArchCol"
         If Full Then
             '**Column Type
             Item = "ColumnType"
             ' A missing value reads as "", so Val gives 0 and ColumnType becomes -1.
-            Dim QueryResult As String = My.Computer.Registry.GetValue(AcadKey, Item, "")
+            Dim QueryResult As String = My.Computer.Registry.GetValue(RegKey, Item, "")
             Dim Subs() As String
             ColumnType = CShort(Val(QueryResult) - 1)
             '**Column Dimensions
@@ -174,7 +174,7 @@ BadExit:
                 ' Value names carry the 1-based type number, the same names SaveDefaultValues
                 ' writes.
                 Item = "Dimensions" & UserFormat(I + 1, 0)
-                QueryResult = My.Computer.Registry.GetValue(AcadKey, Item, "")
+                QueryResult = My.Computer.Registry.GetValue(RegKey, Item, "")
                 Subs = TextUtilities.GetSubStrings(QueryResult, ",")
                 n = ColTypDimNo(I)
                 ColInsNode(I) = Subs(n + 1)
@@ -191,7 +191,7 @@ BadExit:
             '**Rotation Data
             'Read Angle Flag
             Item = "RotationFlag"
-            QueryResult = My.Computer.Registry.GetValue(AcadKey, Item, "")
+            QueryResult = My.Computer.Registry.GetValue(RegKey, Item, "")
             If QueryResult = "1" Then
                 RotationFlag = True
             Else
@@ -199,7 +199,7 @@ BadExit:
             End If
             'Read Angle
             Item = "Rotation"
-            QueryResult = My.Computer.Registry.GetValue(AcadKey, Item, "")
+            QueryResult = My.Computer.Registry.GetValue(RegKey, Item, "")
             ColAngle = Atof(QueryResult)
         End If
 
@@ -272,13 +272,13 @@ BadExit:
 
     Public Function SaveDefaultValues(ByRef SaveMode As Short, ByRef Full As Boolean) As Boolean
         Dim Version As String
-        Dim AcadKey, TraceFile, Item, Value As String
+        Dim RegKey, TraceFile, Item, Value As String
         Dim I As Short
 
         ' Only SaveMode 1 updates the registry; the exchange file is written in every mode.
         If SaveMode = 1 Then
             Version = RegistryUtilities.GetKeyVersion
-            AcadKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Default\ArchCol"
+            RegKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Default\ArchCol"
             If Full Then
                 ' The registry records the page shown in the dialog, while the exchange file below
                 ' records ColumnType.
@@ -286,11 +286,11 @@ BadExit:
 
                 Item = "ColumnType"
                 Value = UserFormat(I, 0)
-                My.Computer.Registry.SetValue(AcadKey, Item, Value)
+                My.Computer.Registry.SetValue(RegKey, Item, Value)
 
                 Value = CreateColDims(CurrentPage)
                 Item = "Dimensions" & UserFormat(I, 0)
-                My.Computer.Registry.SetValue(AcadKey, Item, Value)
+                My.Computer.Registry.SetValue(RegKey, Item, Value)
 
                 Item = "RotationFlag"
                 If RotationFlag Then
@@ -298,11 +298,11 @@ BadExit:
                 Else
                     Value = "0"
                 End If
-                My.Computer.Registry.SetValue(AcadKey, Item, Value)
+                My.Computer.Registry.SetValue(RegKey, Item, Value)
 
                 Value = UserFormat(ColAngle, 1)
                 Item = "Rotation"
-                My.Computer.Registry.SetValue(AcadKey, Item, Value)
+                My.Computer.Registry.SetValue(RegKey, Item, Value)
             End If
         End If
 
@@ -349,24 +349,24 @@ BadExit:
     Public Function ReadColRet() As Integer
         Dim Version As String
         Version = RegistryUtilities.GetKeyVersion
-        Dim AcadKey As String
+        Dim RegKey As String
         Dim Item As String
         Dim QueryResult As String
-        AcadKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Configuration\ArchCol"
+        RegKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Configuration\ArchCol"
         Item = "VbaColRet"
-        QueryResult = My.Computer.Registry.GetValue(AcadKey, Item, "")
+        QueryResult = My.Computer.Registry.GetValue(RegKey, Item, "")
         Return CInt(Val(QueryResult))
     End Function
     Public Sub SaveColRet()
         Dim Version As String
         Version = RegistryUtilities.GetKeyVersion
-        Dim AcadKey As String
+        Dim RegKey As String
         Dim Item As String
         Dim Value As String
-        AcadKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Configuration\ArchCol"
+        RegKey = "HKEY_CURRENT_USER\Software\BelsaFen\" & Version & "\Configuration\ArchCol"
         Value = Format(VbaColRet)
         Item = "VbaColRet"
-        My.Computer.Registry.SetValue(AcadKey, Item, Value)
+        My.Computer.Registry.SetValue(RegKey, Item, Value)
     End Sub
 
     ''' <summary>
@@ -374,7 +374,7 @@ BadExit:
     ''' </summary>
     <LispFunction("VbaArchColumn")>
     Public Function VbaColumn(ByVal theArgs As ResultBuffer) As Integer
-        HelpFileHwnd = 0
+        HelpProcessId = 0
         VbRet = 0
         FirstTime = True
         VbaColRet = CShort(ReadColRet())

@@ -19,29 +19,28 @@ Partial Public Class UserForm1
     End Sub
     Private Sub Help_Click(sender As Object, e As EventArgs) Handles Help.Click
         Dim cmd As String
-        Dim taskid As Long
+        Dim taskid As Integer
         Dim registryKey As String
         Dim registryValue As String
-        Dim exec As String
+        Dim helpPath As String
         Dim registryFound As Boolean
-        ' A nonzero HelpFileHwnd means help was started earlier, so that window is brought to the
+        ' A nonzero HelpProcessId means help was started earlier, so that window is brought to the
         ' front instead of starting a second viewer.
-        If HelpFileHwnd = 0 Then
+        If HelpProcessId = 0 Then
             registryFound = False
             Dim keyversion As String = GetKeyVersion()
 
             registryKey = "HKEY_LOCAL_MACHINE\SOFTWARE\Wow6432Node\BelsaFen\" & keyversion
             registryValue = keyversion + "Path"
-            exec = ""
-            ' A missing key or value leaves exec empty and leads to the error message below.
-            exec = CStr(My.Computer.Registry.GetValue(registryKey, registryValue, ""))
-            If exec <> "" Then
+            ' A missing key or value leaves helpPath empty and leads to the error message below.
+            helpPath = CStr(My.Computer.Registry.GetValue(registryKey, registryValue, ""))
+            If helpPath <> "" Then
                 registryFound = True
             End If
             If registryFound Then
                 ' The "file.chm::topic" form makes the help viewer open this topic instead of the
                 ' start page.
-                cmd = exec + "\ArchHelp.chm::ar_ch2_2.htm"
+                cmd = helpPath + "\ArchHelp.chm::ar_ch2_2.htm"
                 'Die Ausführung übernehmen wir an Windows:
                 On Error Resume Next
                 ' Err is cleared first so that the check below sees only a failure from Shell.
@@ -54,7 +53,7 @@ Partial Public Class UserForm1
                     Exit Sub
                 End If
                 ' Shell returns a process ID, and AppActivate accepts that ID on later clicks.
-                HelpFileHwnd = taskid
+                HelpProcessId = taskid
             Else
                 MsgBox("Error: cannot open Help File (ArchHelp.chm)!",
                        MsgBoxStyle.Critical)
@@ -62,9 +61,9 @@ Partial Public Class UserForm1
         Else
             ' A viewer the user has closed can't be brought forward, so it is started anew.
             On Error Resume Next
-            AppActivate(HelpFileHwnd)
+            AppActivate(HelpProcessId)
             If Err.Number <> 0 Then
-                HelpFileHwnd = 0
+                HelpProcessId = 0
                 Call Help_Click(sender, e)
             End If
         End If

@@ -23,14 +23,9 @@ Module TextUtilities
         'inspact text and set it in a string array
         '*******************************************************************************************
         'set variables
-        Dim PText As String
-        Dim Ble1 As Boolean
+        Dim Done As Boolean
         Dim InspCount As Integer
-        Dim PCount As Short
         Dim Slist(0) As String
-        Dim EText As Integer
-        Dim CountD As Integer
-        Dim Pindex1 As Integer
         Dim PCounter As Short
         Dim PRemainder As String
         '-------------------------------------------------------------------------------------------
@@ -46,21 +41,19 @@ Module TextUtilities
             Exit Function
         End If
         '--
-        EText = Len(Text)
-        '--
         PCounter = 0
         PRemainder = Text
-        Ble1 = False
+        Done = False
         ' The loop ends when no separator is left or the remainder is used up, so a trailing
         ' separator adds no empty element.
-        Do Until Ble1 = True
+        Do Until Done = True
             '--
             'get the index of char 1 ( /r/ )
             '--
             InspCount = InStr(PRemainder, Char1)
             '--
             If InspCount = 0 Then 'there are not more
-                Ble1 = True
+                Done = True
                 '--
                 If PRemainder <> "" Then
                     '--
@@ -111,7 +104,7 @@ Module TextUtilities
                 '--
                 'all elements where put in array
                 '--
-                Ble1 = True
+                Done = True
             End If
             '--
         Loop
@@ -188,22 +181,22 @@ Module TextUtilities
         '*******************************************************************************************
         'set variables
         Dim SOut As String
-        Dim Ble1 As Boolean
+        Dim Done As Boolean
         '-------------------------------------------------------------------------------------------
         'set variables
         SOut = ThisDrawing.Utility.RealToString(Num, ZWCAD.ZcUnits.zcDecimal, Dec)
         '-------------------------------------------------------------------------------------------
         'remove trailing zeros
-        Ble1 = False
+        Done = False
         'only decimals can have trailing zeros
-        If InStr(SOut, ".") = 0 And InStr(SOut, ",") = 0 Then Ble1 = True
+        If InStr(SOut, ".") = 0 And InStr(SOut, ",") = 0 Then Done = True
         ' The check above keeps a whole-number result such as "100" from being cut down to "1".
         ' Only text with a point or comma loses trailing zeros.
-        While Ble1 = False
+        While Done = False
             If Right(SOut, 1) = "0" Then
                 SOut = Left(SOut, Len(SOut) - 1)
             Else
-                Ble1 = True
+                Done = True
             End If
         End While
         '-------------------------------------------------------------------------------------------
@@ -232,28 +225,28 @@ Module TextUtilities
         'set variables
         Dim PCount As Short
         Dim PUBound As Short
-        Dim Ble1 As Boolean
-        Dim Ble2 As Boolean
+        Dim Done As Boolean
+        Dim Found As Boolean
         '-------------------------------------------------------------------------------------------
         'set variables
         PCount = LBound(Slist)
         PUBound = UBound(Slist)
-        Ble1 = False
-        Ble2 = False
+        Done = False
+        Found = False
         '-------------------------------------------------------------------------------------------
-        While Ble1 = False
+        While Done = False
             If Slist(PCount) = Item Then
-                Ble1 = True
-                Ble2 = True
+                Done = True
+                Found = True
             Else
                 PCount = PCount + 1
             End If
             '--
-            If PCount > PUBound Then Ble1 = True
+            If PCount > PUBound Then Done = True
         End While
         '-------------------------------------------------------------------------------------------
         'return the function value
-        IsMember = Ble2
+        IsMember = Found
         '*******************************************************************************************
 
     End Function
@@ -268,8 +261,8 @@ Module TextUtilities
         '*******************************************************************************************
 
         'set variables
-        Dim Ble1 As Boolean
-        Dim Ble2 As Boolean
+        Dim Done As Boolean
+        Dim Found As Boolean
         Dim PCount As Short
         Dim BUND As Short
         Dim PIndex As Short
@@ -277,24 +270,24 @@ Module TextUtilities
         'set variables
         PCount = LBound(Slist)
         BUND = UBound(Slist)
-        Ble1 = False
-        Ble2 = False
+        Done = False
+        Found = False
         '-------------------------------------------------------------------------------------------
         'search ...
-        Do While Ble1 = False
+        Do While Done = False
             If Slist(PCount) = Item Then
-                Ble1 = True
-                Ble2 = True
+                Done = True
+                Found = True
                 PIndex = PCount
             Else
                 PCount = PCount + 1
             End If
             '--
-            If PCount > BUND Then Ble1 = True
+            If PCount > BUND Then Done = True
         Loop
         '-------------------------------------------------------------------------------------------
         'return fuction values
-        If Ble2 = True Then
+        If Found = True Then
             ElementIndex = PIndex
         Else
             ElementIndex = -1
@@ -314,31 +307,31 @@ Module TextUtilities
         'set variables
         Dim Count1 As Integer
         Dim Bund As Integer
-        Dim Ble1 As Boolean
-        Dim Ble2 As Boolean
+        Dim Done As Boolean
+        Dim Found As Boolean
         Dim Pindex As Integer
         '-------------------------------------------------------------------------------------------
         'set variables '
         Count1 = LBound(Slist)
         Bund = UBound(Slist)
-        Ble1 = False
-        Ble2 = False
+        Done = False
+        Found = False
         '-------------------------------------------------------------------------------------------
         'search ...
-        Do While Ble1 = False
+        Do While Done = False
             If Slist(Count1) = Item Then
-                Ble1 = True
-                Ble2 = True
+                Done = True
+                Found = True
                 Pindex = Count1
             Else
                 Count1 = Count1 + 1
             End If
             '--
-            If Count1 > Bund Then Ble1 = True
+            If Count1 > Bund Then Done = True
         Loop
         '-------------------------------------------------------------------------------------------
         'return the function values
-        If Ble2 = True Then
+        If Found = True Then
             SlistIndex = Pindex
         Else
             SlistIndex = -1

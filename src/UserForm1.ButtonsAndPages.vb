@@ -87,7 +87,7 @@ Partial Public Class UserForm1
     ''' </summary>
     Private Sub UpdateSymmetry()
         Dim i As Integer = MultiPage1.SelectedIndex
-        Dim MVar As Double
+        Dim SideOffset As Double
         Dim CHK As Boolean = Mirror.Checked
         'updates the enabled flag
         Select Case i 'index of Multipage1
@@ -109,10 +109,10 @@ Partial Public Class UserForm1
                     ColDims(i, 4) = ColDims(i, 5)
                     ' The web is centred on the flange: with dimension 1 = 60 and dimension 3 =
                     ' 20, dimension 6 becomes (60 - 20) / 2 = 20.
-                    MVar = (ColDims(i, 1) - ColDims(i, 3)) / 2
-                    ColDims(i, 6) = MVar
+                    SideOffset = (ColDims(i, 1) - ColDims(i, 3)) / 2
+                    ColDims(i, 6) = SideOffset
                     TDim4.Text = TDim5.Text
-                    TDim6.Text = UserFormat(MVar, 1)
+                    TDim6.Text = UserFormat(SideOffset, 1)
                     TDim4.Enabled = False
                     TDim6.Enabled = False
                 Else

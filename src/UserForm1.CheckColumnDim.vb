@@ -209,8 +209,6 @@ Partial Public Class UserForm1
                             ' and 4, so that both fit. In symmetric mode only entry 5 is used.
                             If tmp >= tm1 Then
                                 tm1 = tmp
-                            Else
-                                tm1 = tm1
                             End If
                         End If
                         If UserDim < (tm1 + Cfg.MinDiff) Then
@@ -389,8 +387,6 @@ Partial Public Class UserForm1
                             ' symmetric mode only entry 5 is used.
                             If tmp >= tm1 Then
                                 tm1 = tmp
-                            Else
-                                tm1 = tm1
                             End If
                         End If
 

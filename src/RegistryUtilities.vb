@@ -11,7 +11,7 @@ Module RegistryUtilities
         End Get
     End Property
 
-    Function GetAcadVersion() As String
+    Function GetCadVersion() As String
 
         'used to access registry
         '*******************************************************************************************
